@@ -19,40 +19,41 @@ Public Class ID3Reader
         Public Sub ReadFile(ByVal CompleteFileName As String)
 
             ' FileMode.Open throws if the file does not exist. ReadByte throws if the file is
-            ' shorter than the bytes requested.
-            Dim oReader As New IO.BinaryReader(New IO.FileStream(CompleteFileName, IO.FileMode.Open))
+            ' shorter than the bytes requested; Using closes the file either way.
+            Dim oReader As New IO.BinaryReader(New IO.FileStream(CompleteFileName, IO.FileMode.Open, IO.FileAccess.Read))
             Dim iBit As Byte
             Dim iVal As New Text.StringBuilder("")
             Dim iPos As Integer
             Dim len As Integer
 
-            ' Read all bytes
-            iPos = 0
-            ' The first 11 bytes go into the text too. The non-zero bytes at positions 7 to 10 are
-            ' summed into len, so bytes 0,0,2,1 there give len 3.
-            Do While iPos < 11
-                iBit = oReader.ReadByte
-                If iBit <> 0 Then
-                    iVal.Append(Chr(iBit.ToString))
-                    If iPos > 6 Then
-                        len += iBit
+            Using oReader
+                ' Read all bytes
+                iPos = 0
+                ' The first 11 bytes go into the text too. Bytes 6 to 9 hold the tag size in 7-bit
+                ' groups, high group first, so bytes 0,0,2,1 there give len 257.
+                Do While iPos < 11
+                    iBit = oReader.ReadByte
+                    If iBit <> 0 Then
+                        iVal.Append(Chr(iBit.ToString))
+                        If iPos > 5 And iPos < 10 Then
+                            len += CInt(iBit) << (7 * (9 - iPos))
+                        End If
                     End If
-                End If
-                iPos += 1
-            Loop
+                    iPos += 1
+                Loop
 
-            iPos = 0
-            ' The inclusive bound reads len + 1 more bytes. Zero bytes are dropped, so offsets in
-            ' ID3TAG do not match file offsets.
-            Do While iPos <= len
-                iBit = oReader.ReadByte
-                If iBit <> 0 Then
-                    iVal.Append(Chr(iBit.ToString))
-                End If
-                iPos += 1
-            Loop
+                iPos = 0
+                ' The inclusive bound reads len + 1 more bytes. Zero bytes are dropped, so offsets in
+                ' ID3TAG do not match file offsets.
+                Do While iPos <= len
+                    iBit = oReader.ReadByte
+                    If iBit <> 0 Then
+                        iVal.Append(Chr(iBit.ToString))
+                    End If
+                    iPos += 1
+                Loop
 
-            oReader.Close()
+            End Using
 
             Dim ID3TAG As String = iVal.ToString
 
@@ -74,8 +75,9 @@ Public Class ID3Reader
                 ' code 6 takes the next 5 characters. Any exception, such as reading past the end,
                 ' gives "Unknown".
                 title = ID3TAG.Substring(ID3TAG.IndexOf(FRAME) + FRAME.Length + 1, Asc(ID3TAG.Substring(ID3TAG.IndexOf(FRAME) + FRAME.Length, 1)) - 1)
-                ' An empty value or exactly Chr(12) & "@" is also reported as "Unknown".
-                If (title = "" Or title = Chr(12) & "@") Then
+                ' A missing frame, an empty value or exactly Chr(12) & "@" is also reported as
+                ' "Unknown".
+                If (ID3TAG.IndexOf(FRAME) < 0 Or title = "" Or title = Chr(12) & "@") Then
                     title = "Unknown"
                 End If
             Catch ex As Exception

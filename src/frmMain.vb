@@ -58,18 +58,24 @@ Public Class frmMain
         'If There Are No Sub-Folders
         If SubFolders.Length = 0 Then
             MoveTheFiles(CurrentFolder, RootFolder)
-            ' Delete only removes an empty folder; any file still here, such as a non-MP3 file or
-            ' a failed move, makes it throw.
-            CurrentFolder.Delete()
+            ' Delete only removes an empty folder, so a folder that still holds a file, such as a
+            ' non-MP3 file or a failed move, is kept.
+            Try
+                CurrentFolder.Delete()
+            Catch
+            End Try
         Else
             Dim SubCurrentFolder As IO.DirectoryInfo
             For Each SubCurrentFolder In SubFolders
                 RecursiveLoop(SubCurrentFolder, RootFolder)
             Next
             ' Subfolders are handled first so that this folder holds no folders when it is
-            ' deleted.
+            ' deleted, unless one of them was kept.
             MoveTheFiles(CurrentFolder, RootFolder)
-            CurrentFolder.Delete()
+            Try
+                CurrentFolder.Delete()
+            Catch
+            End Try
         End If
     End Sub
 
@@ -87,7 +93,13 @@ Public Class frmMain
         For Each objCurFile In arrFiles
             If (objCurFile.Extension.ToUpper = ".MP3") Then
                 If NewFolder Is Nothing Then
-                    ID3v1Tag.ReadFile(objCurFile.FullName)
+                    Try
+                        ID3v1Tag.ReadFile(objCurFile.FullName)
+                    Catch
+                        ' An unreadable file, such as a very short or locked one, keeps no earlier
+                        ' file's artist: with none, the move below fails and is logged.
+                        ID3v1Tag = New ID3Reader.ID3v1
+                    End Try
 
                     Try
                         ' An existing artist folder is fine, and any failure here shows up as a
@@ -171,14 +183,16 @@ Public Class frmMain
         ' The format pads and rounds, e.g. 3.456 seconds gives "0003.46".
         sOutput.Append("Time Elapsed : " & sElapsed.TotalSeconds.ToString("0000.00") & " Seconds." & vbNewLine & vbNewLine & vbNewLine)
         ' Index 2 is "No Log File", and objLogFile stays Nothing, hence the check before Close.
-        If cboLogFile.SelectedIndex < 2 Then
-            objLogFile.Write(sOutput.ToString)
-        End If
-
-        ' Release memory for file.
-        If Not objLogFile Is Nothing Then
-            objLogFile.Close()
-        End If
+        Try
+            If cboLogFile.SelectedIndex < 2 Then
+                objLogFile.Write(sOutput.ToString)
+            End If
+        Finally
+            ' Release memory for file, even when writing it fails.
+            If Not objLogFile Is Nothing Then
+                objLogFile.Close()
+            End If
+        End Try
 
         Me.Enabled = True
         Cursor.Current = Cursors.Default

@@ -18,21 +18,21 @@ Public Class ID3ReaderTests
     <Fact>
     Public Sub ReadsEveryTextFrame()
         Dim Path As String = IO.Path.GetTempFileName()
-        WriteMp3(Path, "TIT2", "Song", "TPE1", "Queen", "TALB", "Album", "TRCK", "7", "TORY", "1975", "TCON", "Rock", "COMM", "Nice", "TLEN", "354000")
+        ' The title makes the tag over 128 bytes long, so its size takes two 7-bit groups.
+        WriteMp3(Path, "TIT2", "Bohemian Rhapsody (Live at the Rainbow Theatre, London, November 1974)", "TPE1", "Queen", "TALB", "Album", "TRCK", "7", "TORY", "1975", "TCON", "Rock", "COMM", "Nice", "TLEN", "354000")
         Dim Tag As New ID3Reader.ID3v1(Path)
         IO.File.Delete(Path)
-        Assert.Equal({"Song", "Queen", "Album", "7", "1975", "Rock", "Nice", "354000"},
+        Assert.Equal({"Bohemian Rhapsody (Live at the Rainbow Theatre, London, November 1974)", "Queen", "Album", "7", "1975", "Rock", "Nice", "354000"},
                      {Tag.Title, Tag.Artist, Tag.Album, Tag.Track, Tag.Year, Tag.Genre, Tag.Comment, Tag.Length})
     End Sub
 
     <Fact>
-    Public Sub EmptyOrUnreadableFrameIsUnknown()
+    Public Sub EmptyOrMissingFrameIsUnknown()
         Dim Path As String = IO.Path.GetTempFileName()
-        ' The tag is longer than the length ID3Reader works out, so the album's text is cut off.
-        WriteMp3(Path, "TIT2", "", "TPE1", "Queen", "TALB", New String("a"c, 100))
+        WriteMp3(Path, "TIT2", "", "TPE1", "Queen")
         Dim Tag As New ID3Reader.ID3v1(Path)
         IO.File.Delete(Path)
-        Assert.Equal({"Unknown", "Queen", "Unknown"}, {Tag.Title, Tag.Artist, Tag.Album})
+        Assert.Equal({"Unknown", "Queen", "Unknown"}, {Tag.Title, Tag.Artist, Tag.Year})
     End Sub
 
 End Class

@@ -108,12 +108,15 @@ Public Class MainWindowTests
     Public Sub OrganizeMovesEachMp3IntoItsArtistFolder()
         ID3ReaderTests.WriteMp3(InFolder("a.mp3"), "TIT2", "Back In Black", "TPE1", "AC/DC")
         ID3ReaderTests.WriteMp3(InFolder("b.MP3"), "TIT2", "Bicycle Race", "TPE1", "Queen")
+        IO.File.WriteAllText(InFolder("short.mp3"), "")
         IO.File.WriteAllText(InFolder("notes.txt"), "")
         ChooseFolder()
         RunMove()
         Assert.True(IO.File.Exists(InFolder("ACDC", "a.mp3")))
         Assert.True(IO.File.Exists(InFolder("Queen", "b.MP3")))
-        Assert.Equal({"File Management Log.txt", "notes.txt"}, FileNames())
+        ' short.mp3 is too short to read, so it stays and the log says so.
+        Assert.Equal({"File Management Log.txt", "notes.txt", "short.mp3"}, FileNames())
+        Assert.Contains("<<<ERROR>>>   Could Not Move: " & InFolder("short.mp3"), IO.File.ReadAllText(InFolder("File Management Log.txt")))
     End Sub
 
     <Fact>
@@ -121,12 +124,15 @@ Public Class MainWindowTests
         IO.Directory.CreateDirectory(InFolder("Queen", "Live"))
         IO.File.WriteAllText(InFolder("Queen", "b.mp3"), "")
         IO.File.WriteAllText(InFolder("Queen", "Live", "c.mp3"), "")
+        IO.File.WriteAllText(InFolder("Queen", "Live", "cover.jpg"), "")
         IO.File.WriteAllText(InFolder("d.mp3"), "")
         ChooseFolder()
         Main.cboMode.SelectedIndex = 1
         Main.cboLogFile.SelectedIndex = 2
         RunMove()
-        Assert.Empty(IO.Directory.GetDirectories(Folder))
+        ' Live still holds cover.jpg, so it and Queen are kept.
+        Assert.Equal({InFolder("Queen")}, IO.Directory.GetDirectories(Folder))
+        Assert.Equal({InFolder("Queen", "Live", "cover.jpg")}, IO.Directory.GetFiles(InFolder("Queen"), "*", IO.SearchOption.AllDirectories))
         Assert.Equal({"b.mp3", "c.mp3", "d.mp3"}, FileNames())
     End Sub
 
