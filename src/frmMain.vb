@@ -247,7 +247,7 @@ Public Class frmMain
         Refresh()
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbout.Click
+    Private Sub btnAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbout.Click
         Dim About As New frmAbout
         About.ShowDialog()
     End Sub
