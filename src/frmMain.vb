@@ -23,7 +23,6 @@ Public Class frmMain
         If CanRunNow Then
             Dim CurrentFolder As IO.DirectoryInfo
             Dim RootFolder As New IO.DirectoryInfo(strDir)
-            Dim i As Integer = 0
             ' Only the time of day is kept, so the elapsed time assumes the run ends on the day it
             ' began.
             Dim StartTime As Date = CDate(Now.TimeOfDay.ToString)
@@ -208,9 +207,6 @@ Public Class frmMain
     End Sub
 
     Public Sub SetDirectory()
-        Dim intLength As Integer = 1
-        Dim bolConfirmed As Boolean = True
-
         With FolderBrowserDialog1
             .Description = "Select the directory you would like to preform the mp3 organization in."
             .ShowNewFolderButton = False
