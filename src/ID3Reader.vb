@@ -34,7 +34,7 @@ Public Class ID3Reader
                 Do While iPos < 11
                     iBit = oReader.ReadByte
                     If iBit <> 0 Then
-                        iVal.Append(Chr(iBit.ToString))
+                        iVal.Append(Chr(iBit))
                         If iPos > 5 And iPos < 10 Then
                             len += CInt(iBit) << (7 * (9 - iPos))
                         End If
@@ -48,7 +48,7 @@ Public Class ID3Reader
                 Do While iPos <= len
                     iBit = oReader.ReadByte
                     If iBit <> 0 Then
-                        iVal.Append(Chr(iBit.ToString))
+                        iVal.Append(Chr(iBit))
                     End If
                     iPos += 1
                 Loop
