@@ -69,21 +69,21 @@ Public Class ID3Reader
         End Sub
 
         Private Function GetFrameFromid3tag(ByVal ID3TAG As String, ByVal FRAME As String)
-            Dim title As String
+            Dim frameText As String
             Try
                 ' The character right after the frame ID is taken as the text length plus one, so
                 ' code 6 takes the next 5 characters. Any exception, such as reading past the end,
                 ' gives "Unknown".
-                title = ID3TAG.Substring(ID3TAG.IndexOf(FRAME) + FRAME.Length + 1, Asc(ID3TAG.Substring(ID3TAG.IndexOf(FRAME) + FRAME.Length, 1)) - 1)
+                frameText = ID3TAG.Substring(ID3TAG.IndexOf(FRAME) + FRAME.Length + 1, Asc(ID3TAG.Substring(ID3TAG.IndexOf(FRAME) + FRAME.Length, 1)) - 1)
                 ' A missing frame, an empty value or exactly Chr(12) & "@" is also reported as
                 ' "Unknown".
-                If (ID3TAG.IndexOf(FRAME) < 0 Or title = "" Or title = Chr(12) & "@") Then
-                    title = "Unknown"
+                If (ID3TAG.IndexOf(FRAME) < 0 Or frameText = "" Or frameText = Chr(12) & "@") Then
+                    frameText = "Unknown"
                 End If
             Catch ex As Exception
-                title = "Unknown"
+                frameText = "Unknown"
             End Try
-            Return title
+            Return frameText
         End Function
 
         Public ReadOnly Property Album() As String

@@ -84,7 +84,7 @@ Public Class frmMain
     Private Sub MoveTheFiles(ByVal CurrentFolder As IO.DirectoryInfo, Optional ByVal NewFolder As IO.DirectoryInfo = Nothing)
         Dim objCurFile As IO.FileInfo
         Dim arrFiles() As IO.FileInfo
-        Dim ErrorMessage As String
+        Dim OriginalPath As String
         Dim ID3v1Tag As New ID3Reader.ID3v1
 
         arrFiles = CurrentFolder.GetFiles
@@ -110,21 +110,21 @@ Public Class frmMain
                     Try
                         ' MoveTo changes objCurFile.FullName to the new path, so the old path is
                         ' saved first for the log line.
-                        ErrorMessage = objCurFile.FullName
+                        OriginalPath = objCurFile.FullName
                         ' The folder path must end in a backslash (strDir supplies one), since the
                         ' artist folder name is joined straight onto it.
                         objCurFile.MoveTo(CurrentFolder.FullName & CleanBadFilenameChars(ID3v1Tag.Artist) & "\" & objCurFile.Name)
-                        sOutput.Append("File: " & ErrorMessage & " Moved To: " & objCurFile.FullName & vbNewLine)
+                        sOutput.Append("File: " & OriginalPath & " Moved To: " & objCurFile.FullName & vbNewLine)
                     Catch
                         intErrorCount += 1
                         ' The move failed, so FullName here is still the original path.
                         sOutput.Append("<<<ERROR>>>   Could Not Move: " & objCurFile.FullName & vbNewLine)
                     End Try
                 Else
-                    ErrorMessage = objCurFile.FullName
+                    OriginalPath = objCurFile.FullName
                     Try
                         objCurFile.MoveTo(NewFolder.FullName & objCurFile.Name)
-                        sOutput.Append("File: " & ErrorMessage & " Moved To: " & objCurFile.FullName & vbNewLine)
+                        sOutput.Append("File: " & OriginalPath & " Moved To: " & objCurFile.FullName & vbNewLine)
                     Catch
                         intErrorCount += 1
                         sOutput.Append("<<<ERROR>>>   Could Not Move: " & objCurFile.FullName & vbNewLine)
