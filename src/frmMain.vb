@@ -164,7 +164,7 @@ Public Class frmMain
 
         ' Create or Append to log file. 
         If cboLogFile.SelectedIndex = 0 Then
-            ' False overwrites any earlier log; True at 141 appends to it.
+            ' False overwrites any earlier log; True below appends to it.
             objLogFile = New System.IO.StreamWriter(strDir & "File Management Log.txt", False)
         ElseIf cboLogFile.SelectedIndex = 1 Then
             objLogFile = New System.IO.StreamWriter(strDir & "File Management Log.txt", True)
